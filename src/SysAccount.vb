@@ -181,9 +181,9 @@ Public Class SysAccount
         ' Group joins run only after CommitChanges, so the account exists when its path is added.
         Dim nowG As DirectoryEntry
 
-        ' Each name must be an existing group. Find throws when a name is not found, and by then
-        ' the user has already been created.
-        Dim UserGroups As String() = Split(sttData.UserGroups, ",")
+        ' An empty list means no group. Each name must be an existing group. Find throws when a
+        ' name is not found, and by then the user has already been created.
+        Dim UserGroups As String() = If(sttData.UserGroups = "", New String() {}, Split(sttData.UserGroups, ","))
 
         For i As Integer = 0 To UBound(UserGroups)
             nowG = Account.Children.Find(UserGroups(i), "Group")

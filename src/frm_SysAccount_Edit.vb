@@ -14,11 +14,11 @@ Public Class frm_SysAccount_Edit
         FillGroups()
         SysAccount.UserAccount_Read(UA, UserName)
         ' An empty Name after the read is treated as a missing account. The form disposes itself
-        ' and Exit Sub skips filling any field.
+        ' once ShowDialog has opened it, and Exit Sub skips filling any field.
         If UA.Name = "" Then
             MsgBox("没有这个本地帐户，可能不存在或者已经被删除！")
             UA = Nothing
-            Dispose()
+            BeginInvoke(New MethodInvoker(AddressOf Dispose))
             Exit Sub
         End If
         Txt_UserName.Text = UA.Name
@@ -27,9 +27,9 @@ Public Class frm_SysAccount_Edit
         '设置用户所属的组别
         strGroups = SysAccount.GetUserGroups(UA.Name)
         For i = 0 To clb_Groups.Items.Count - 1
-            ' Membership is a substring test against the whole string from GetUserGroups, not a
-            ' match on separate names.
-            If InStr(strGroups, clb_Groups.Items(i).ToString) > 0 Then
+            ' Membership is a whole-name match against the list from GetUserGroups, as in
+            ' ModifyUserGroups.
+            If InStr("," & strGroups & ",", "," & clb_Groups.Items(i).ToString & ",") > 0 Then
                 '设置已经选中
                 clb_Groups.SetItemChecked(i, True)
             End If
@@ -253,7 +253,7 @@ Public Class frm_SysAccount_Edit
     ''' Any change here unticks Ckb_LoginCPWD. It becomes available again only when both
     ''' Ckb_NotChangePWD and Ckb_NotExpire are clear.
     ''' </summary>
-    Private Sub Ckb_NotChangePWD_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Ckb_NotChangePWD_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Ckb_NotChangePWD.CheckStateChanged
         If Ckb_NotChangePWD.Checked = False And Ckb_NotExpire.Checked = False Then
             Ckb_LoginCPWD.Checked = False
             Ckb_LoginCPWD.Enabled = True
@@ -268,7 +268,7 @@ Public Class frm_SysAccount_Edit
     ''' Ticking forces Ckb_NotChangePWD and Ckb_NotExpire off and locks them. Unticking re-enables
     ''' them but also clears them, so earlier choices are not restored.
     ''' </summary>
-    Private Sub Ckb_LoginCPWD_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Ckb_LoginCPWD_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Ckb_LoginCPWD.CheckedChanged
         If Ckb_LoginCPWD.Checked = True Then
             Ckb_NotChangePWD.Checked = False
             Ckb_NotChangePWD.Enabled = False
@@ -286,7 +286,7 @@ Public Class frm_SysAccount_Edit
     ''' <summary>
     ''' Same rule as the Ckb_NotChangePWD handler, so either box locks out Ckb_LoginCPWD.
     ''' </summary>
-    Private Sub Ckb_NotExpire_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Ckb_NotExpire_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Ckb_NotExpire.CheckedChanged
         If Ckb_NotChangePWD.Checked = False And Ckb_NotExpire.Checked = False Then
             Ckb_LoginCPWD.Checked = False
             Ckb_LoginCPWD.Enabled = True

@@ -85,7 +85,7 @@ Public Class frm_SysAccount_New
 
     End Sub
 
-    Private Sub Ckb_NotChangePWD_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Ckb_NotChangePWD_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Ckb_NotChangePWD.CheckStateChanged
 
         ' Must-change-at-next-login is offered only when both other options are off. Any change
         ' clears it.
@@ -98,7 +98,7 @@ Public Class frm_SysAccount_New
         End If
     End Sub
 
-    Private Sub Ckb_LoginCPWD_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Ckb_LoginCPWD_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Ckb_LoginCPWD.CheckedChanged
 
         ' Checking must-change clears and locks both other options. Unchecking also clears them
         ' but unlocks them.
@@ -115,7 +115,7 @@ Public Class frm_SysAccount_New
         End If
     End Sub
 
-    Private Sub Ckb_NotExpire_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Ckb_NotExpire_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Ckb_NotExpire.CheckedChanged
 
         If Ckb_NotChangePWD.Checked = False And Ckb_NotExpire.Checked = False Then
             Ckb_LoginCPWD.Checked = False
