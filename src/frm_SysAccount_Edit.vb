@@ -13,11 +13,12 @@ Public Class frm_SysAccount_Edit
         ' clb_Groups.Items.
         FillGroups()
         SysAccount.UserAccount_Read(UA, UserName)
-        ' An empty Name after the read is treated as a missing account. The form disposes itself
-        ' once ShowDialog has opened it, and Exit Sub skips filling any field.
+        ' An empty Name after the read is treated as a missing account. The form closes, and
+        ' disposes itself once ShowDialog has opened it; Exit Sub skips filling any field.
         If UA.Name = "" Then
             MsgBox("没有这个本地帐户，可能不存在或者已经被删除！")
             UA = Nothing
+            DialogResult = DialogResult.Cancel
             BeginInvoke(New MethodInvoker(AddressOf Dispose))
             Exit Sub
         End If
@@ -391,6 +392,8 @@ Public Class frm_SysAccount_Edit
                 MsgBox("操作成功！")
                 ' The main list is refreshed before this dialog is disposed.
                 Call frm_Main.RefreshTB()
+                ' Setting DialogResult ends ShowDialog; a bare Dispose would leave the main window disabled.
+                DialogResult = DialogResult.OK
                 Dispose()
             Case Else
                 MsgBox(ret)

@@ -78,6 +78,8 @@ Public Class frm_SysAccount_New
             Case "OK"
                 MsgBox("操作成功！")
                 frm_Main.RefreshTB()
+                ' Setting DialogResult ends ShowDialog; a bare Dispose would leave the main window disabled.
+                DialogResult = DialogResult.OK
                 Me.Dispose
             Case Else
                 MsgBox(AA)

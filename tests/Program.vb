@@ -31,7 +31,8 @@ Friend Module Program
     ''' <summary>
     ''' Runs act while a timer answers what it opens: each message box is read and answered Yes, each
     ''' other dialog is handed once to onDialog, whose failure closes the dialog and is thrown at the
-    ''' end. Returns the texts of the message boxes.
+    ''' end. Then, with the messages left handled as the program's loop would, every open window must
+    ''' take input again. Returns the texts of the message boxes.
     ''' </summary>
     Friend Function Answer(ByVal act As Action, Optional ByVal onDialog As Action(Of Form) = Nothing) As List(Of String)
         Dim texts As New List(Of String)
@@ -64,8 +65,13 @@ Friend Module Program
             timer.Start()
             act()
         End Using
+        Application.DoEvents()
         If failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
         Assert.True(handed Or onDialog Is Nothing, "no dialog opened")
+        Dim isEnabled As MethodInfo = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUI").GetMethod("IsEnabled", BindingFlags.NonPublic Or BindingFlags.Static)
+        For Each f As Form In Application.OpenForms
+            Assert.True(isEnabled.Invoke(Nothing, {f.Handle}), f.Name & " is left disabled")
+        Next
         Return texts
     End Function
 
