@@ -22,32 +22,26 @@ Public Class EditTests
         Assert.Contains("Administrator|管理员|新描述|停用", Rows(main))
         Assert.Equal(&H10203, Read("Administrator").UserFlags)
         Assert.NotEmpty(PasswordHash("Administrator"))
-        SelectRow(main, "Administrator")
-        Dim after As String = Nothing
-        Answer(AddressOf main.Tsb_Edit.PerformClick,
-            Sub(dialog As frm_SysAccount_Edit)
-                after = Shown(dialog)
-                dialog.Btn_Close.PerformClick()
-            End Sub)
-        Assert.Equal("Administrator|管理员|新描述|Power Users|0011", after)
+        Assert.Equal("Administrator|管理员|新描述|Power Users|0011", ShownByEdit(main, "Administrator"))
     End Sub
 
     <Fact>
-    Public Sub EditOfAnAccountThatIsGoneSaysSoAndClosesAndTheNextEditLoadsAfresh()
+    Public Sub AnAccountThatIsGoneIsReportedOnOpeningWhichLeavesTheNextEditFreshAndOnSaving()
         Dim main As frm_Main = StartMain()
         SysAccount.UserAccount_Delete("Guest")
         SelectRow(main, "Guest")
         Dim texts As List(Of String) = Answer(
             Sub() GetType(Control).GetMethod("OnMouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main.ListView1, {New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)}))
         Assert.Equal({"没有这个本地帐户，可能不存在或者已经被删除！"}, texts)
-        SelectRow(main, "Administrator")
-        Dim shownNext As String = Nothing
-        Answer(AddressOf main.Tsb_Edit.PerformClick,
+        Assert.Equal("Administrator||管理计算机(域)的内置帐户|Administrators|0010", ShownByEdit(main, "Administrator"))
+        texts = Answer(AddressOf main.Tsb_Edit.PerformClick,
             Sub(dialog As frm_SysAccount_Edit)
-                shownNext = Shown(dialog)
+                SysAccount.UserAccount_Delete("Administrator")
+                dialog.Btn_Edit.PerformClick()
+                Assert.True(dialog.Btn_Edit.Enabled And dialog.Btn_Close.Enabled)
                 dialog.Btn_Close.PerformClick()
             End Sub)
-        Assert.Equal("Administrator||管理计算机(域)的内置帐户|Administrators|0010", shownNext)
+        Assert.Equal({"没有这个帐户！"}, texts)
     End Sub
 
     <Theory>
@@ -128,6 +122,18 @@ Public Class EditTests
                 dialog.Btn_Close.PerformClick()
             End Sub)
     End Sub
+
+    ''' <summary>What 编辑 on the named row shows; the dialog is closed again.</summary>
+    Private Shared Function ShownByEdit(ByVal main As frm_Main, ByVal name As String) As String
+        Dim result As String = Nothing
+        SelectRow(main, name)
+        Answer(AddressOf main.Tsb_Edit.PerformClick,
+            Sub(dialog As frm_SysAccount_Edit)
+                result = Shown(dialog)
+                dialog.Btn_Close.PerformClick()
+            End Sub)
+        Return result
+    End Function
 
     ''' <summary>name|full name|description|ticked groups|the boxes LoginCPWD, NotChangePWD, NotExpire, IsStop ticked.</summary>
     Private Shared Function Shown(ByVal dialog As frm_SysAccount_Edit) As String
