@@ -101,13 +101,16 @@ Public Class SysAccount
                     If member.Name = UserName Then
                         If Len(G_Name) > 0 Then G_Name = G_Name & ","
                         G_Name = G_Name & DE.Properties("Name")(0).ToString
+                        member.Dispose()
                         ' Stop at the first hit so each group is listed once.
                         Exit For
                     End If
+                    member.Dispose()
                     member = Nothing
                 Next
             End If
         Next
+        AST.Dispose()
         AST = Nothing
         Return G_Name
     End Function
@@ -128,10 +131,12 @@ Public Class SysAccount
                 G_Name = DE.Properties("Name")(0).ToString
                 For Each obj In DE.Invoke("Members")
                     member = New DirectoryEntry(obj)
-                    If member.Name = UserName Then
+                    If member.Name.ToUpper = UserName.ToUpper Then
                         Fnd = True
+                        member.Dispose()
                         Exit For
                     End If
+                    member.Dispose()
                     member = Nothing
                 Next
                 If Not Fnd Then
@@ -141,15 +146,18 @@ Public Class SysAccount
                     If InStr("," & UserGroups & ",", "," & G_Name & ",") > 0 Then
                         userG = AST.Children.Find(G_Name, "Group")
                         userG.Invoke("Add", UserPath)
+                        userG.Dispose()
                     End If
                 Else
                     If InStr("," & UserGroups & ",", "," & G_Name & ",") = 0 Then
                         userG = AST.Children.Find(G_Name, "Group")
                         userG.Invoke("Remove", UserPath)
+                        userG.Dispose()
                     End If
                 End If
             End If
         Next
+        AST.Dispose()
         AST = Nothing
     End Sub
     Public Shared Function UserAccount_New(ByVal sttData As sttUserAccount) As String
@@ -299,7 +307,7 @@ Public Class SysAccount
                         ElseIf tmpString = 545 Then
                             .Invoke("Put", "UserFlags", 547)
                         ElseIf tmpString = 577 Then
-                            .Invoke("Put", "UserFlags", 547)
+                            .Invoke("Put", "UserFlags", 579)
                         ElseIf tmpString = 609 Then
                             .Invoke("Put", "UserFlags", 611)
                         ElseIf tmpString = 66049 Then
@@ -332,7 +340,7 @@ Public Class SysAccount
                         ElseIf tmpString = 577 Then
                             .Invoke("Put", "UserFlags", 513)
                         ElseIf tmpString = 579 Then
-                            .Invoke("Put", "UserFlags", 609)
+                            .Invoke("Put", "UserFlags", 577)
                         ElseIf tmpString = 611 Then
                             .Invoke("Put", "UserFlags", 609)
                         ElseIf tmpString = 66051 Then

@@ -79,10 +79,10 @@ Public Class frm_SysAccount_Edit
                 Ckb_IsStop.Enabled = True
             Case &H241
                 Ckb_LoginCPWD.Checked = False
-                Ckb_NotChangePWD.Checked = False
+                Ckb_NotChangePWD.Checked = True
                 Ckb_NotExpire.Checked = False
                 Ckb_IsStop.Checked = False
-                Ckb_LoginCPWD.Enabled = True
+                Ckb_LoginCPWD.Enabled = False
                 Ckb_NotChangePWD.Enabled = True
                 Ckb_NotExpire.Enabled = True
                 Ckb_IsStop.Enabled = True
@@ -350,9 +350,9 @@ Public Class frm_SysAccount_Edit
             ' when Ckb_IsStop is ticked.
             If Ckb_NotChangePWD.Checked = True And Ckb_NotExpire.Checked = False Then
                 If Ckb_IsStop.Checked = False Then
-                    UA.UserFlags = &H261
+                    UA.UserFlags = &H241
                 Else
-                    UA.UserFlags = &H263
+                    UA.UserFlags = &H243
                 End If
             Else
                 ' For example, ticking only Ckb_NotExpire and Ckb_IsStop gives &H10203.

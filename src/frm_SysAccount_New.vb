@@ -43,7 +43,7 @@ Public Class frm_SysAccount_New
         If Ckb_LoginCPWD.Checked = True Then
             sttAccount.UserFlags = &H800221
         ElseIf Ckb_NotChangePWD.Checked = True And Ckb_NotExpire.Checked = False Then
-            sttAccount.UserFlags = &H261
+            sttAccount.UserFlags = &H241
         ElseIf Ckb_NotChangePWD.Checked = False And Ckb_NotExpire.Checked = True Then
             sttAccount.UserFlags = &H10201
         ElseIf Ckb_NotChangePWD.Checked = False And Ckb_NotExpire.Checked = False Then

@@ -16,7 +16,7 @@ Public Class AddTests
             End Sub)
         Assert.Equal({"操作成功！"}, texts)
         Assert.Contains("alice|Alice Wang|会计|激活", Rows(main))
-        Assert.Equal(&H261, Read("alice").UserFlags)
+        Assert.Equal(&H241, Read("alice").UserFlags)
         Assert.Equal("Power Users,Users", SysAccount.GetUserGroups("alice"))
         Assert.NotEmpty(PasswordHash("alice"))
     End Sub
@@ -40,7 +40,7 @@ Public Class AddTests
 
     <Theory>
     <InlineData(True, True, False, &H10241)>
-    <InlineData(True, False, False, &H261)>
+    <InlineData(True, False, False, &H241)>
     <InlineData(False, True, False, &H10201)>
     <InlineData(False, False, False, &H201)>
     <InlineData(False, False, True, &H800221)>

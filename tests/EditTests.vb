@@ -47,8 +47,8 @@ Public Class EditTests
     <Theory>
     <InlineData(False, False, False, False, &H201)>
     <InlineData(False, False, False, True, &H203)>
-    <InlineData(False, True, False, False, &H261)>
-    <InlineData(False, True, False, True, &H263)>
+    <InlineData(False, True, False, False, &H241)>
+    <InlineData(False, True, False, True, &H243)>
     <InlineData(False, False, True, False, &H10201)>
     <InlineData(False, False, True, True, &H10203)>
     <InlineData(False, True, True, False, &H10241)>
@@ -75,7 +75,7 @@ Public Class EditTests
     <InlineData(&H203, "0001", "1111")>
     <InlineData(&H221, "0000", "1111")>
     <InlineData(&H223, "0001", "1111")>
-    <InlineData(&H241, "0000", "1111")>
+    <InlineData(&H241, "0100", "0111")>
     <InlineData(&H243, "0101", "0111")>
     <InlineData(&H261, "0100", "0111")>
     <InlineData(&H263, "0101", "0111")>

@@ -42,17 +42,23 @@ Public Class MainWindowTests
         Assert.Equal({"Administrator||管理计算机(域)的内置帐户|激活"}, Rows(main))
     End Sub
 
-    <Fact>
-    Public Sub DisableThenEnableTurnsTheRowIconAndButtons()
+    <Theory>
+    <InlineData(66049, 66051)>
+    <InlineData(577, 579)>
+    Public Sub DisableThenEnableTurnsTheRowIconAndButtons(ByVal enabled As Integer, ByVal disabled As Integer)
         Dim main As frm_Main = StartMain()
+        Dim doc As XDocument = XDocument.Load(Store)
+        doc.Root.Elements("User").First(Function(u) u.@Name = "Administrator").SetAttributeValue("UserFlags", enabled)
+        doc.Save(Store)
+        main.Tsb_Refresh.PerformClick()
         SelectRow(main, "Administrator")
         main.Tsb_NotActive.PerformClick()
-        Assert.Equal(66051, Read("Administrator").UserFlags)
+        Assert.Equal(disabled, Read("Administrator").UserFlags)
         Assert.Contains("Administrator||管理计算机(域)的内置帐户|停用", Rows(main))
         SelectRow(main, "Administrator")
         Assert.True(main.Tsb_Active.Enabled)
         main.Tsb_Active.PerformClick()
-        Assert.Equal(66049, Read("Administrator").UserFlags)
+        Assert.Equal(enabled, Read("Administrator").UserFlags)
         Assert.Contains("Administrator||管理计算机(域)的内置帐户|激活", Rows(main))
     End Sub
 
