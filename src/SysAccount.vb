@@ -17,82 +17,80 @@ Public Class SysAccount
     '帐户管理---------------------------
     Public Shared Sub GetUserAccountCols(ByRef tmpCol As Collection)
         Dim Account As New DirectoryEntry("WinNT://" & System.Environment.MachineName)
-        Dim FindFlage As Boolean = False
 
-        ' sttUserAccount is a Structure, so each Add boxes a copy and reusing uName for every
+        ' sttUserAccount is a Structure, so each Add boxes a copy and reusing UA for every
         ' entry does not alias earlier items.
-        Dim uName As sttUserAccount = New sttUserAccount()
+        Dim UA As sttUserAccount = New sttUserAccount()
         For Each ac As DirectoryEntry In Account.Children
             If ac.SchemaClassName.ToUpper = "USER" Then
-                uName.Name = ac.Properties("Name")(0).ToString
+                UA.Name = ac.Properties("Name")(0).ToString
                 If ac.Properties("FullName").Count > 0 Then
-                    uName.FullName = ac.Properties("FullName")(0).ToString
+                    UA.FullName = ac.Properties("FullName")(0).ToString
                 Else
-                    uName.FullName = ""
+                    UA.FullName = ""
                 End If
                 If ac.Properties("Description").Count > 0 Then
-                    uName.Description = ac.Properties("Description")(0).ToString
+                    UA.Description = ac.Properties("Description")(0).ToString
                 Else
-                    uName.Description = ""
+                    UA.Description = ""
                 End If
                 If ac.Properties("UserFlags").Count > 0 Then
                     ' The string converts implicitly to Long. A missing value becomes -1, which
                     ' GetUserFlagsText reports as "未知状态".
-                    uName.UserFlags = ac.Properties("UserFlags")(0).ToString
+                    UA.UserFlags = ac.Properties("UserFlags")(0).ToString
                 Else
-                    uName.UserFlags = -1
+                    UA.UserFlags = -1
                 End If
-                uName.StatusTxt = GetUserFlagsText(uName.UserFlags)
-                tmpCol.Add(uName)
+                UA.StatusTxt = GetUserFlagsText(UA.UserFlags)
+                tmpCol.Add(UA)
             End If
         Next
         Account.Dispose()
-        uName = Nothing
+        UA = Nothing
     End Sub
     Public Shared Sub GetGroupAccountCols(ByRef tmpCol As Collection, Optional ByVal NotShowStop As Boolean = True)
         Dim Account As New DirectoryEntry("WinNT://" & System.Environment.MachineName)
-        Dim FindFlage As Boolean = False
 
-        Dim uName As sttUserAccount = New sttUserAccount()
+        Dim UA As sttUserAccount = New sttUserAccount()
         For Each ac As DirectoryEntry In Account.Children
             If ac.SchemaClassName.ToUpper = "GROUP" Then
-                uName.Name = ac.Properties("Name")(0).ToString
+                UA.Name = ac.Properties("Name")(0).ToString
                 If ac.Properties("FullName").Count > 0 Then
-                    uName.FullName = ac.Properties("FullName")(0).ToString
+                    UA.FullName = ac.Properties("FullName")(0).ToString
                 Else
-                    uName.FullName = ""
+                    UA.FullName = ""
                 End If
                 If ac.Properties("Description").Count > 0 Then
-                    uName.Description = ac.Properties("Description")(0).ToString
+                    UA.Description = ac.Properties("Description")(0).ToString
                 Else
-                    uName.Description = ""
+                    UA.Description = ""
                 End If
                 If ac.Properties("UserFlags").Count > 0 Then
-                    uName.UserFlags = ac.Properties("UserFlags")(0).ToString
+                    UA.UserFlags = ac.Properties("UserFlags")(0).ToString
                 Else
-                    uName.UserFlags = -1
+                    UA.UserFlags = -1
                 End If
-                uName.StatusTxt = GetUserFlagsText(uName.UserFlags)
+                UA.StatusTxt = GetUserFlagsText(UA.UserFlags)
                 ' Entries whose status text contains "停用" are dropped unless NotShowStop is False.
                 ' This depends on every disabled text in GetUserFlagsText keeping that word.
-                If InStr(uName.StatusTxt, "停用") = 0 Or Not NotShowStop Then
-                    tmpCol.Add(uName)
+                If InStr(UA.StatusTxt, "停用") = 0 Or Not NotShowStop Then
+                    tmpCol.Add(UA)
                 End If
             End If
         Next
         Account.Dispose()
-        uName = Nothing
+        UA = Nothing
     End Sub
     ''' <summary>
     ''' Returns the names of all groups that contain UserName, comma-separated, or "" when there are
     ''' none. Every group's member list is enumerated, so cost grows with groups times members.
     ''' </summary>
     Public Shared Function GetUserGroups(ByVal UserName As String) As String
-        Dim AST As New DirectoryEntry("WinNT://" & System.Environment.MachineName)
+        Dim Account As New DirectoryEntry("WinNT://" & System.Environment.MachineName)
         Dim member As DirectoryEntry
         Dim obj As Object
         Dim G_Name As String = ""
-        For Each DE As DirectoryEntry In AST.Children
+        For Each DE As DirectoryEntry In Account.Children
             If DE.SchemaClassName.ToUpper = "GROUP" Then
                 For Each obj In DE.Invoke("Members")
                     member = New DirectoryEntry(obj)
@@ -110,8 +108,8 @@ Public Class SysAccount
                 Next
             End If
         Next
-        AST.Dispose()
-        AST = Nothing
+        Account.Dispose()
+        Account = Nothing
         Return G_Name
     End Function
     ''' <summary>
@@ -119,13 +117,13 @@ Public Class SysAccount
     ''' added where listed but absent, and removed where present but not listed.
     ''' </summary>
     Public Shared Sub ModifyUserGroups(ByVal UserName As String, ByVal UserPath As String, ByVal UserGroups As String)
-        Dim AST As New DirectoryEntry("WinNT://" & System.Environment.MachineName)
+        Dim Account As New DirectoryEntry("WinNT://" & System.Environment.MachineName)
         Dim member As DirectoryEntry
         Dim obj As Object
         Dim userG As DirectoryEntry
         Dim G_Name As String = ""
         Dim Fnd As Boolean
-        For Each DE As DirectoryEntry In AST.Children
+        For Each DE As DirectoryEntry In Account.Children
             If DE.SchemaClassName.ToUpper = "GROUP" Then
                 Fnd = False
                 G_Name = DE.Properties("Name")(0).ToString
@@ -144,21 +142,21 @@ Public Class SysAccount
                     ' ",Users,Power Users," contains ",Users," but "Admin" does not match
                     ' ",Administrators,". Group names therefore must not contain commas.
                     If InStr("," & UserGroups & ",", "," & G_Name & ",") > 0 Then
-                        userG = AST.Children.Find(G_Name, "Group")
+                        userG = Account.Children.Find(G_Name, "Group")
                         userG.Invoke("Add", UserPath)
                         userG.Dispose()
                     End If
                 Else
                     If InStr("," & UserGroups & ",", "," & G_Name & ",") = 0 Then
-                        userG = AST.Children.Find(G_Name, "Group")
+                        userG = Account.Children.Find(G_Name, "Group")
                         userG.Invoke("Remove", UserPath)
                         userG.Dispose()
                     End If
                 End If
             End If
         Next
-        AST.Dispose()
-        AST = Nothing
+        Account.Dispose()
+        Account = Nothing
     End Sub
     Public Shared Function UserAccount_New(ByVal sttData As sttUserAccount) As String
         Dim Account As New DirectoryEntry("WinNT://" & System.Environment.MachineName)
@@ -195,7 +193,7 @@ Public Class SysAccount
 
         For i As Integer = 0 To UBound(UserGroups)
             nowG = Account.Children.Find(UserGroups(i), "Group")
-            nowG.Invoke("Add", NewUser.Path.ToString)
+            nowG.Invoke("Add", NewUser.Path)
             nowG.CommitChanges()
         Next
 
@@ -205,7 +203,7 @@ Public Class SysAccount
     End Function
     Public Shared Function UserAccount_Edit(ByVal sttData As sttUserAccount) As String
         Dim Account As New DirectoryEntry("WinNT://" & System.Environment.MachineName)
-        Dim NewUser As DirectoryEntry
+        Dim User As DirectoryEntry
         Dim FindFlage As Boolean = False
 
         For Each ac As DirectoryEntry In Account.Children
@@ -219,9 +217,9 @@ Public Class SysAccount
         End If
 
         ' Find uses sttData.Name as given, after the case-insensitive existence check above.
-        NewUser = Account.Children.Find(sttData.Name, "User")
+        User = Account.Children.Find(sttData.Name, "User")
 
-        With NewUser
+        With User
             ' In edits, a blank FullName, PassWord or Description means "leave unchanged", so
             ' these fields cannot be cleared here.
             If sttData.FullName <> "" Then
@@ -235,13 +233,13 @@ Public Class SysAccount
             If sttData.PassWord <> "" Then .Invoke("SetPassword", sttData.PassWord)
             If sttData.Description <> "" Then .Invoke("Put", "Description", sttData.Description)
 
-            PutUserTags(sttData, NewUser)
+            PutUserTags(sttData, User)
 
             .CommitChanges()
         End With
 
         ' UserGroups is the complete desired list; groups not named in it lose this user.
-        ModifyUserGroups(sttData.Name, NewUser.Path.ToString, sttData.UserGroups)
+        ModifyUserGroups(sttData.Name, User.Path, sttData.UserGroups)
 
         Account.Dispose()
         Return "OK"
@@ -256,7 +254,7 @@ Public Class SysAccount
             Account.Children.Remove(NewUser)
         Catch ex As Exception
             Account.Dispose()
-            Return ex.Message.ToString
+            Return ex.Message
         End Try
 
         Account.Dispose()
@@ -292,35 +290,35 @@ Public Class SysAccount
     End Sub
     Public Shared Function UserAccount_Disable(ByVal UserName As String, ByVal IsDisable As Boolean) As String
         Dim Account As New DirectoryEntry("WinNT://" & System.Environment.MachineName)
-        Dim NewUser As DirectoryEntry
+        Dim User As DirectoryEntry
         Try
-            NewUser = Account.Children.Find(UserName, "User")
-            With NewUser
+            User = Account.Children.Find(UserName, "User")
+            With User
                 ' Each disabled value is the enabled value plus 2, for example 513 -> 515 and
                 ' 66049 -> 66051. Values not in the table fall back to 515, which discards any
                 ' other flag settings.
                 If IsDisable Then
                     If .Properties("UserFlags").Count > 0 Then
-                        Dim tmpString As Object = .Properties("UserFlags")(0)
-                        If tmpString = 513 Then
+                        Dim UserFlags As Object = .Properties("UserFlags")(0)
+                        If UserFlags = 513 Then
                             .Invoke("Put", "UserFlags", 515)
-                        ElseIf tmpString = 545 Then
+                        ElseIf UserFlags = 545 Then
                             .Invoke("Put", "UserFlags", 547)
-                        ElseIf tmpString = 577 Then
+                        ElseIf UserFlags = 577 Then
                             .Invoke("Put", "UserFlags", 579)
-                        ElseIf tmpString = 609 Then
+                        ElseIf UserFlags = 609 Then
                             .Invoke("Put", "UserFlags", 611)
-                        ElseIf tmpString = 66049 Then
+                        ElseIf UserFlags = 66049 Then
                             .Invoke("Put", "UserFlags", 66051)
-                        ElseIf tmpString = 66081 Then
+                        ElseIf UserFlags = 66081 Then
                             .Invoke("Put", "UserFlags", 66083)
-                        ElseIf tmpString = 66113 Then
+                        ElseIf UserFlags = 66113 Then
                             .Invoke("Put", "UserFlags", 66115)
-                        ElseIf tmpString = 66145 Then
+                        ElseIf UserFlags = 66145 Then
                             .Invoke("Put", "UserFlags", 66147)
-                        ElseIf tmpString = 8389121 Then
+                        ElseIf UserFlags = 8389121 Then
                             .Invoke("Put", "UserFlags", 8389123)
-                        ElseIf tmpString = 8389153 Then
+                        ElseIf UserFlags = 8389153 Then
                             .Invoke("Put", "UserFlags", 8389155)
                         Else
                             .Invoke("Put", "UserFlags", 515)
@@ -332,28 +330,28 @@ Public Class SysAccount
                     ' Enabling subtracts 2, for example 8389123 -> 8389121. Unlisted values fall
                     ' back to 513, which likewise discards other settings.
                     If .Properties("UserFlags").Count > 0 Then
-                        Dim tmpString As Object = .Properties("UserFlags")(0)
-                        If tmpString = 515 Then
+                        Dim UserFlags As Object = .Properties("UserFlags")(0)
+                        If UserFlags = 515 Then
                             .Invoke("Put", "UserFlags", 513)
-                        ElseIf tmpString = 547 Then
+                        ElseIf UserFlags = 547 Then
                             .Invoke("Put", "UserFlags", 545)
-                        ElseIf tmpString = 577 Then
+                        ElseIf UserFlags = 577 Then
                             .Invoke("Put", "UserFlags", 513)
-                        ElseIf tmpString = 579 Then
+                        ElseIf UserFlags = 579 Then
                             .Invoke("Put", "UserFlags", 577)
-                        ElseIf tmpString = 611 Then
+                        ElseIf UserFlags = 611 Then
                             .Invoke("Put", "UserFlags", 609)
-                        ElseIf tmpString = 66051 Then
+                        ElseIf UserFlags = 66051 Then
                             .Invoke("Put", "UserFlags", 66049)
-                        ElseIf tmpString = 66083 Then
+                        ElseIf UserFlags = 66083 Then
                             .Invoke("Put", "UserFlags", 66081)
-                        ElseIf tmpString = 66115 Then
+                        ElseIf UserFlags = 66115 Then
                             .Invoke("Put", "UserFlags", 66113)
-                        ElseIf tmpString = 66147 Then
+                        ElseIf UserFlags = 66147 Then
                             .Invoke("Put", "UserFlags", 66145)
-                        ElseIf tmpString = 8389123 Then
+                        ElseIf UserFlags = 8389123 Then
                             .Invoke("Put", "UserFlags", 8389121)
-                        ElseIf tmpString = 8389155 Then
+                        ElseIf UserFlags = 8389155 Then
                             .Invoke("Put", "UserFlags", 8389153)
                         Else
                             .Invoke("Put", "UserFlags", 513)
@@ -364,11 +362,11 @@ Public Class SysAccount
                 End If
                 .CommitChanges()
                 .Close()
-                NewUser = Nothing
+                User = Nothing
             End With
         Catch ex As Exception
             Account.Dispose()
-            Return ex.Message.ToString
+            Return ex.Message
         End Try
         Account.Dispose()
         Return "OK"
