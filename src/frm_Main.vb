@@ -3,7 +3,7 @@ Imports System.DirectoryServices
 
 Public Class frm_Main
     Dim Resx As System.Resources.ResourceManager
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frm_Main_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The resource base name is built from ProductName, so the status images are found only
         ' while it matches the project's resource namespace.
         Resx = New Resources.ResourceManager(My.Application.Info.ProductName & ".Resources", Reflection.Assembly.GetExecutingAssembly)

@@ -66,13 +66,13 @@ Public Class frm_SysAccount_New
         sttAccount.UserGroups = Groups
 
         '添加用户
-        Dim AA As String = UserAccount_New(sttAccount)
+        Dim ret As String = UserAccount_New(sttAccount)
         sttAccount = Nothing
         Btn_Add.Enabled = True
         Btn_Close.Enabled = True
         
         '检测增加结果
-        Select Case AA
+        Select Case ret
             ' UserAccount_New returns "OK" on success. Any other string is shown to the user as
             ' the error message, and the dialog stays open.
             Case "OK"
@@ -82,7 +82,7 @@ Public Class frm_SysAccount_New
                 DialogResult = DialogResult.OK
                 Me.Dispose
             Case Else
-                MsgBox(AA)
+                MsgBox(ret)
         End Select
 
     End Sub
